@@ -1,0 +1,309 @@
+Imports System.Net.Sockets
+Imports System.Text
+Imports DAP_KeyRing
+
+
+Public Class tcp_client
+
+
+    Dim client As TcpClient
+    Const BYTES_TO_READ As Integer = 255
+    Dim readBuffer(BYTES_TO_READ) As Byte
+    Dim strHost As String
+    Dim intPort As Integer
+    Dim WithEvents cTimer As Timer
+
+
+    Dim objPublicKeyGenerator As PublicKeyGenerator = New PublicKeyGenerator
+    Dim objMyKeyPair As KeyPair = objPublicKeyGenerator.MakeKeyPair
+    Dim useEncryption As Boolean
+
+    Dim strNonce As String
+    Dim strUser As String
+    Dim strPass As String
+    Dim blnAuth As Boolean = False
+
+    Enum ConnectionState
+        CONNECTING = 1
+        CONNECTED = 2
+        RECEIVING = 3
+        DISCONNECTED = 100
+        TCPERROR = 101
+    End Enum
+
+    Dim cState As ConnectionState
+
+    Event ConnectionStateChange(ByVal ConnectionStateChange As ConnectionState)
+
+
+    Enum EnumMsgState
+        EMPTY = 0
+        RECEIVING = 1
+        RECEIVED = 1
+    End Enum
+
+    Dim msgState As EnumMsgState
+
+    Dim msgStack As String = ""
+
+    Public Sub New()
+        'Set inital connection state
+
+        'To handle large messages we create a stack to store the large messages
+        'Blocklandmodem sends messages that can be of a large size and sometimes are sent
+        'in chunks instead of being sent at once
+
+        'To ensure that we use encrypted messages set the variable useEncryption to true
+        useEncryption = True
+
+        'Default own Key
+        objMyKeyPair.PrivateKey.Label = "My Private Key"
+        objMyKeyPair.PublicKey.Label = "My Public Key"
+
+        objMyKeyPair.PrivateKey.Key = "<RSAKeyValue>YOUR_PRIVATE_KEY_PLACEHOLDER</RSAKeyValue>"
+
+        objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>5Dl7N8dU02tuM0t4fGzBc035d07E3C84yYSswKffvg3Vye999g2yWuLDjyIUcfkchgg+Q3q3w+XnNCRQx6iFCM3MijCZ4CPreOxZ2bwnHC+VVSgqTMgUe5riQKlljw02ZmuduFcWp6Z+JzuDj9WCbd/OB+U2Eg17LYjYxSnLz3M=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
+        cState = ConnectionState.DISCONNECTED
+        RaiseEvent ConnectionStateChange(cState)
+        cTimer = New Timer
+
+    End Sub
+
+    Public Sub New(ByVal host As String, ByVal port As Integer)
+        'Set inital connection state
+
+        'To handle large messages we create a stack to store the large messages
+        'Blocklandmodem sends messages that can be of a large size and sometimes are sent
+        'in chunks instead of being sent at once
+        strHost = host
+        intPort = port
+        'To ensure that we do not use encrypted messages set the variable useEncryption to false
+        useEncryption = False
+
+        'Default own Key
+        objMyKeyPair.PrivateKey.Label = "My Private Key"
+        objMyKeyPair.PublicKey.Label = "My Public Key"
+
+        objMyKeyPair.PrivateKey.Key = "<RSAKeyValue>YOUR_PRIVATE_KEY_PLACEHOLDER</RSAKeyValue>"
+
+        objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>5Dl7N8dU02tuM0t4fGzBc035d07E3C84yYSswKffvg3Vye999g2yWuLDjyIUcfkchgg+Q3q3w+XnNCRQx6iFCM3MijCZ4CPreOxZ2bwnHC+VVSgqTMgUe5riQKlljw02ZmuduFcWp6Z+JzuDj9WCbd/OB+U2Eg17LYjYxSnLz3M=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
+        cState = ConnectionState.DISCONNECTED
+        RaiseEvent ConnectionStateChange(cState)
+
+        cTimer = New Timer
+
+    End Sub
+
+    Public Sub Connect()
+        cState = ConnectionState.CONNECTING
+
+        RaiseEvent ConnectionStateChange(cState)
+
+        If IsNothing(client) Then
+            If strHost = "" Then
+                Throw New ArgumentException("No host parameter set when calling connect in module tcp_client")
+            ElseIf intPort = 0 Then
+                Throw New ArgumentException("No port parameter set when calling connect in module tcp_client")
+            Else
+
+                client = New TcpClient(strHost, intPort)
+                ' Start reading Asynchronously
+                client.GetStream.BeginRead(readBuffer, 0, BYTES_TO_READ, AddressOf doRead, Nothing)
+                cState = ConnectionState.CONNECTED
+                RaiseEvent ConnectionStateChange(cState)
+            End If
+        End If
+
+    End Sub
+
+    Public Sub Connect(ByVal host As String, ByVal port As Integer)
+        cState = ConnectionState.CONNECTING
+
+        RaiseEvent ConnectionStateChange(cState)
+        If IsNothing(client) Then
+
+            client = New TcpClient(host, port)
+            ' Start reading Asynchronously
+            client.GetStream.BeginRead(readBuffer, 0, BYTES_TO_READ, AddressOf doRead, Nothing)
+            cState = ConnectionState.CONNECTED
+            RaiseEvent ConnectionStateChange(cState)
+        End If
+
+
+    End Sub
+
+    Public Sub Disconnect()
+        If IsNothing(client) = False Then
+            If cState < 100 Then
+                SendMessage("DISCONNECT")
+            End If
+            cTimer.Interval = 250
+            cTimer.Enabled = True
+        End If
+        blnAuth = False
+    End Sub
+
+
+    Private Sub doRead(ByVal ar As IAsyncResult)
+
+        Dim readBytes As Integer
+
+        Try
+            ' when reading is complete, read the string from the buffer.
+            readBytes = CInt(client.GetStream.EndRead(ar))
+        Catch e As Exception
+            ' Connection closed by other side
+            cState = ConnectionState.DISCONNECTED
+            RaiseEvent ConnectionStateChange(cState)
+        End Try
+
+        If readBytes > 0 Then
+
+            Dim decResult As String
+            decResult = System.Text.Encoding.UTF8.GetString(readBuffer, 0, readBytes)
+
+
+            ' Parse read message into a state
+            If (InStr(decResult, "||>>MB<<||") And msgState = EnumMsgState.EMPTY) Then
+                cState = ConnectionState.RECEIVING
+                RaiseEvent ConnectionStateChange(cState)
+                msgStack = decResult
+                msgState = EnumMsgState.RECEIVING
+
+            ElseIf msgState = EnumMsgState.RECEIVING Then
+                cState = ConnectionState.RECEIVING
+                RaiseEvent ConnectionStateChange(cState)
+                msgStack = msgStack & decResult
+                msgState = EnumMsgState.RECEIVING
+            End If
+
+            If InStr(decResult, "||<<MB>>||") Then
+                cState = ConnectionState.CONNECTED
+                RaiseEvent ConnectionStateChange(cState)
+                'Decrypt it
+                If useEncryption Then
+                    Dim encrBL As New CryptographyFunctions
+                    Dim deMsg As String = encrBL.Decrypt(objMyKeyPair, Split(msgStack, "|")(4))
+                    encrBL = Nothing
+                    'Is this the part where we send the auth
+                    If blnAuth Then
+                        Dim objResult() As String = Split(deMsg, vbCrLf)
+
+                        Dim intCounter As Integer
+
+
+                        For intCounter = 0 To UBound(objResult)
+                            messageReceived(objResult(intCounter))
+                        Next
+                    Else
+                        'If not then look if it is the part where we request the auth
+                        If deMsg.Contains("!AUTH!=") Then
+                            Dim strMsg As String = Trim(Split(deMsg, "=")(1))
+                            strNonce = strMsg
+                            Dim md5crypto As New md5crypto
+                            SendMessage("!AUTH!=" & (md5crypto.MD5EncodePassword(strUser & strPass & strNonce)))
+
+                            blnAuth = True
+
+
+                        End If
+
+                    End If
+
+                Else
+                    'If we dont use encryption then remove tagging and send it to the upper layers to be given on
+                    messageReceived(Split(msgStack, "|")(4))
+                End If
+
+                msgState = EnumMsgState.EMPTY
+            End If
+
+        End If
+
+        ' begin reading again
+        Try
+            ' In case this connection closed, a CNX_EXCEPTION would trigger
+            client.GetStream.BeginRead(readBuffer, 0, BYTES_TO_READ, AddressOf doRead, Nothing)
+
+        Catch e As Exception
+
+            cState = ConnectionState.DISCONNECTED
+            RaiseEvent ConnectionStateChange(cState)
+            messageReceived(e.ToString())
+
+        End Try
+    End Sub
+
+    Event tcpMsgReceived(ByVal msg As String)
+
+    Private Sub messageReceived(ByVal message As String)
+        RaiseEvent tcpMsgReceived(message)
+    End Sub
+
+
+    Public Sub SendMessage(ByVal msg As String)
+
+        Try
+            If Not client Is Nothing Then
+
+                Dim swSend As New System.IO.StreamWriter(client.GetStream())
+                If useEncryption Then
+                    Dim encrBL As New CryptographyFunctions
+                    Dim strEncrMsg As String = ""
+                    strEncrMsg = "||>>MB<<||" & encrBL.Encrypt(objMyKeyPair, msg) & "||<<MB>>||"
+                    encrBL = Nothing
+                    swSend.Write(strEncrMsg)
+                Else
+                    swSend.Write(msg & vbCrLf)
+                End If
+                swSend.Flush()
+
+            End If
+
+
+        Catch ex As Exception
+            cState = ConnectionState.TCPERROR
+            RaiseEvent ConnectionStateChange(cState)
+        End Try
+    End Sub
+
+    Public ReadOnly Property State() As ConnectionState
+        Get
+            State = cState
+        End Get
+
+    End Property
+    Private Sub cTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cTimer.Tick
+        cTimer.Enabled = False
+        Try
+            client.Close()
+            cState = ConnectionState.DISCONNECTED
+            RaiseEvent ConnectionStateChange(cState)
+            client = Nothing
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Public WriteOnly Property uName() As String
+
+        Set(ByVal value As String)
+            strUser = value
+        End Set
+    End Property
+    Public WriteOnly Property passW() As String
+
+        Set(ByVal value As String)
+            strPass = value
+        End Set
+    End Property
+    Public Property nonce() As String
+
+        Get
+            Return strNonce
+        End Get
+        Set(ByVal value As String)
+            strNonce = value
+        End Set
+    End Property
+End Class
