@@ -60,9 +60,9 @@ Public Class tcp_client
         objMyKeyPair.PrivateKey.Label = "My Private Key"
         objMyKeyPair.PublicKey.Label = "My Public Key"
 
-        objMyKeyPair.PrivateKey.Key = "<RSAKeyValue>YOUR_PRIVATE_KEY_PLACEHOLDER</RSAKeyValue>"
+        objMyKeyPair.PrivateKey.Key = "<RSAKeyValue><Modulus>40jItOwqU3+SZvfBNS4lBZptVv6g684aj+rB8t2I/N1ZlEBAhaLff+SsR3/ycLUHORGj0DGtL8ry+5U7h4mYRnU3HhnuHW8b9ARL44iyoFPQXmTyvuMw0m9y0JlMYR46DBJHJLvNGpca1eWe+0kXna25yn8eW+99delbb8Xh+Ts=</Modulus><Exponent>AQAB</Exponent><P>82pXsNtSQ+DCxCQXHSNoxM8CpA/1H8PKve33PbaC7cwdKPnttzVRW0hTnu2TcC8XC9e0jxnY82mKJDSPgYtPfQ==</P><Q>7wjxYcOnKfhTD7061I+PxZC2uM4UUqz7g/syc/Z7NerPyoktj0pDU/i/sAg3uzqCexXD7a4GMsoJN2Yw+kc5Fw==</Q><DP>ewY9ScqfemUHqyBeekCiPA4wVIEoL6TCPFogQpWS+OLXvhULWzRcaRlWAhYrFWEHcdnUjRrQNr4ZrpDOEvg49Q==</DP><DQ>ZG7NfNZIFkpQG/zWCxmGvuve2ic8QsCLrRiOSkr12eGfDOo2Sk5Zm56Ya84IHJKo4C509Bh6YjyhQrWdPotOYQ==</DQ><InverseQ>UkS+VGenXloYBw1fe/BJsvYqxY6z1+01kCH9nM6E+e2szT9i3pxkwrNznNjzb+BzyXOXwtQuq1UqHjugNv+3vg==</InverseQ><D>DCQ+PJQFKtK80m1Xz+x4I9V9E9GkbRRkjN2goMW+5Ks6dtX73Ge4AtAHeAZYwDabfSv5EU0mEFCKLHBrbrEmBjvE5GNwkd7TYKU7fC2R2LfFIbvNx2ePitb/7H+hHxt817PACzVN/+JD2sZLoXtkaWpdLeBcGGx0WvrxmSueqYk=</D></RSAKeyValue>"
 
-        objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>5Dl7N8dU02tuM0t4fGzBc035d07E3C84yYSswKffvg3Vye999g2yWuLDjyIUcfkchgg+Q3q3w+XnNCRQx6iFCM3MijCZ4CPreOxZ2bwnHC+VVSgqTMgUe5riQKlljw02ZmuduFcWp6Z+JzuDj9WCbd/OB+U2Eg17LYjYxSnLz3M=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
+        objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>utS3A+ZM6+u5kG7qCon8jlCj465nxMfLuJfozi3NjDEUpsAex2RM7LdmZrtThbwgPNC0DE0WziwbVs8eRYga8w+6Q/7gzBUnO4rDBPBLBzQQ2YsgHodaoFOLb9LT/it7toUFVPA6x+lBIAEF4iHaby1oX4lPVwWsQKISqdf7zgc=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
         cState = ConnectionState.DISCONNECTED
         RaiseEvent ConnectionStateChange(cState)
         cTimer = New Timer
@@ -84,9 +84,9 @@ Public Class tcp_client
         objMyKeyPair.PrivateKey.Label = "My Private Key"
         objMyKeyPair.PublicKey.Label = "My Public Key"
 
-        objMyKeyPair.PrivateKey.Key = "<RSAKeyValue>YOUR_PRIVATE_KEY_PLACEHOLDER</RSAKeyValue>"
+        objMyKeyPair.PrivateKey.Key = "<RSAKeyValue><Modulus>40jItOwqU3+SZvfBNS4lBZptVv6g684aj+rB8t2I/N1ZlEBAhaLff+SsR3/ycLUHORGj0DGtL8ry+5U7h4mYRnU3HhnuHW8b9ARL44iyoFPQXmTyvuMw0m9y0JlMYR46DBJHJLvNGpca1eWe+0kXna25yn8eW+99delbb8Xh+Ts=</Modulus><Exponent>AQAB</Exponent><P>82pXsNtSQ+DCxCQXHSNoxM8CpA/1H8PKve33PbaC7cwdKPnttzVRW0hTnu2TcC8XC9e0jxnY82mKJDSPgYtPfQ==</P><Q>7wjxYcOnKfhTD7061I+PxZC2uM4UUqz7g/syc/Z7NerPyoktj0pDU/i/sAg3uzqCexXD7a4GMsoJN2Yw+kc5Fw==</Q><DP>ewY9ScqfemUHqyBeekCiPA4wVIEoL6TCPFogQpWS+OLXvhULWzRcaRlWAhYrFWEHcdnUjRrQNr4ZrpDOEvg49Q==</DP><DQ>ZG7NfNZIFkpQG/zWCxmGvuve2ic8QsCLrRiOSkr12eGfDOo2Sk5Zm56Ya84IHJKo4C509Bh6YjyhQrWdPotOYQ==</DQ><InverseQ>UkS+VGenXloYBw1fe/BJsvYqxY6z1+01kCH9nM6E+e2szT9i3pxkwrNznNjzb+BzyXOXwtQuq1UqHjugNv+3vg==</InverseQ><D>DCQ+PJQFKtK80m1Xz+x4I9V9E9GkbRRkjN2goMW+5Ks6dtX73Ge4AtAHeAZYwDabfSv5EU0mEFCKLHBrbrEmBjvE5GNwkd7TYKU7fC2R2LfFIbvNx2ePitb/7H+hHxt817PACzVN/+JD2sZLoXtkaWpdLeBcGGx0WvrxmSueqYk=</D></RSAKeyValue>"
 
-        objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>5Dl7N8dU02tuM0t4fGzBc035d07E3C84yYSswKffvg3Vye999g2yWuLDjyIUcfkchgg+Q3q3w+XnNCRQx6iFCM3MijCZ4CPreOxZ2bwnHC+VVSgqTMgUe5riQKlljw02ZmuduFcWp6Z+JzuDj9WCbd/OB+U2Eg17LYjYxSnLz3M=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
+        objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>utS3A+ZM6+u5kG7qCon8jlCj465nxMfLuJfozi3NjDEUpsAex2RM7LdmZrtThbwgPNC0DE0WziwbVs8eRYga8w+6Q/7gzBUnO4rDBPBLBzQQ2YsgHodaoFOLb9LT/it7toUFVPA6x+lBIAEF4iHaby1oX4lPVwWsQKISqdf7zgc=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
         cState = ConnectionState.DISCONNECTED
         RaiseEvent ConnectionStateChange(cState)
 
@@ -163,27 +163,22 @@ Public Class tcp_client
             decResult = System.Text.Encoding.UTF8.GetString(readBuffer, 0, readBytes)
 
 
-            ' Parse read message into a state
-            If (InStr(decResult, "||>>MB<<||") And msgState = EnumMsgState.EMPTY) Then
+            ' Frames may come several in one read, or one across several reads: gather them all
+            msgStack = msgStack & decResult
+            If InStr(msgStack, "||>>MB<<||") Then
                 cState = ConnectionState.RECEIVING
                 RaiseEvent ConnectionStateChange(cState)
-                msgStack = decResult
-                msgState = EnumMsgState.RECEIVING
-
-            ElseIf msgState = EnumMsgState.RECEIVING Then
-                cState = ConnectionState.RECEIVING
-                RaiseEvent ConnectionStateChange(cState)
-                msgStack = msgStack & decResult
                 msgState = EnumMsgState.RECEIVING
             End If
 
-            If InStr(decResult, "||<<MB>>||") Then
+            Dim frame As String = takeFrame(msgStack)
+            Do Until frame Is Nothing
                 cState = ConnectionState.CONNECTED
                 RaiseEvent ConnectionStateChange(cState)
                 'Decrypt it
                 If useEncryption Then
                     Dim encrBL As New CryptographyFunctions
-                    Dim deMsg As String = encrBL.Decrypt(objMyKeyPair, Split(msgStack, "|")(4))
+                    Dim deMsg As String = encrBL.Decrypt(objMyKeyPair, frame)
                     encrBL = Nothing
                     'Is this the part where we send the auth
                     If blnAuth Then
@@ -212,12 +207,18 @@ Public Class tcp_client
 
                 Else
                     'If we dont use encryption then remove tagging and send it to the upper layers to be given on
-                    messageReceived(Split(msgStack, "|")(4))
+                    messageReceived(frame)
                 End If
 
                 msgState = EnumMsgState.EMPTY
-            End If
+                frame = takeFrame(msgStack)
+            Loop
 
+        Else
+            ' Connection closed by other side: stop reading
+            cState = ConnectionState.DISCONNECTED
+            RaiseEvent ConnectionStateChange(cState)
+            Exit Sub
         End If
 
         ' begin reading again
@@ -235,6 +236,19 @@ Public Class tcp_client
     End Sub
 
     Event tcpMsgReceived(ByVal msg As String)
+
+    ''' <summary>
+    ''' Takes the first whole frame ||>>MB<<||…||<<MB>>|| off the front of stack, with anything
+    ''' before it, and returns what the frame holds; Nothing while no whole frame is there.
+    ''' </summary>
+    Friend Shared Function takeFrame(ByRef stack As String) As String
+        Dim frameStart As Integer = stack.IndexOf("||>>MB<<||")
+        If frameStart < 0 Then Return Nothing
+        Dim frameEnd As Integer = stack.IndexOf("||<<MB>>||", frameStart + 10)
+        If frameEnd < 0 Then Return Nothing
+        takeFrame = stack.Substring(frameStart + 10, frameEnd - frameStart - 10)
+        stack = stack.Substring(frameEnd + 10)
+    End Function
 
     Private Sub messageReceived(ByVal message As String)
         RaiseEvent tcpMsgReceived(message)

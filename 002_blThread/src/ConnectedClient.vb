@@ -41,8 +41,8 @@ Public Class ConnectedClient
         readThread.Start()
         Me.objMyKeyPair.PublicKey.Label = "My Public Key"
         Me.objMyKeyPair.PrivateKey.Label = "My Private Key"
-        Me.objMyKeyPair.PrivateKey.Key = "<RSAKeyValue>PRIVATE_KEY_PLACEHOLDER</RSAKeyValue>"
-        Me.objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>y1qeiCexkhlToi3UkGjjilkX5X8JyvJ6AN76VD89XX3400XREE3cgqMdMk/kZu4bA2ef+qqOAAjIWoTDxzriBp8f2uQHmxxTdnLI73ruvQx0EFxxLZ+OB6iKMBi5hevrNM/ZKxJvxQIqfyZJLIarkUVc4aoHkTcR/7qiKaXa/W8=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
+        Me.objMyKeyPair.PrivateKey.Key = "<RSAKeyValue><Modulus>utS3A+ZM6+u5kG7qCon8jlCj465nxMfLuJfozi3NjDEUpsAex2RM7LdmZrtThbwgPNC0DE0WziwbVs8eRYga8w+6Q/7gzBUnO4rDBPBLBzQQ2YsgHodaoFOLb9LT/it7toUFVPA6x+lBIAEF4iHaby1oX4lPVwWsQKISqdf7zgc=</Modulus><Exponent>AQAB</Exponent><P>3XGCjipZ4fbRy19t2UL8D2VzvgkiaGv5qk7UHESU6NkaQY+8RdqJUIvfVwQvdtTfpqvdVta6mdwlmt4NXiv4QQ==</P><Q>1/x2phX41jQeudjh47wbsSbCFkdsMdNVVnvloAOb86zN9JkO8U1Nnb4U42dAlVDvbg9oR0M66EJAkdIqpiz0Rw==</Q><DP>k6bF+GkAuYxLYqFkq0Lgsptgy0tn59xnAknBYH/SElgAC8r9LE6E1HIPHwQpacCSx5083lQa49BIOrTokOwcgQ==</DP><DQ>qQUifHp5TndfDCTTMPpF2W3xOKoP2zX8dD9kxMHOSvSR/7W/YcoS0Tys8AAfJDpABCr+ebX85UDjcrm7Mmu/hQ==</DQ><InverseQ>sqEr4TtadnSisHBJY7L5GvweBrasehtueLrATSejhyKjQUhZ8kgIjID4Pj2rQbtbIQUpBgUiNcQSppBur0Yamg==</InverseQ><D>Fbv5LnL0L93UUIEWqPM0djnbVvlLCRFVGbxSUOnzJ4PuKxfefMOmT0Nmnjzckoo4FdsRlvzA0ms/IvIlS2FyAPHIPkskL/opP3D9mebFxq1hmMoDi3LB4swFrykgSloNLlruPPdSxMXtSyJnhS4RPS6htIowQ4/SSL+vHB7KrAE=</D></RSAKeyValue>"
+        Me.objMyKeyPair.PublicKey.Key = "<RSAKeyValue><Modulus>40jItOwqU3+SZvfBNS4lBZptVv6g684aj+rB8t2I/N1ZlEBAhaLff+SsR3/ycLUHORGj0DGtL8ry+5U7h4mYRnU3HhnuHW8b9ARL44iyoFPQXmTyvuMw0m9y0JlMYR46DBJHJLvNGpca1eWe+0kXna25yn8eW+99delbb8Xh+Ts=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
     End Sub
 
     Property Username() As String
@@ -79,20 +79,19 @@ Public Class ConnectedClient
                 Dim msg As String = Text.Encoding.UTF8.GetString(b, 0, n)
 
 
-                If InStr(msg, "||>>MB<<||") And Me.msgState = EnumMsgState.EMPTY Then
-                    Me.msgStack = msg
-                    Me.msgState = EnumMsgState.RECEIVING
-                ElseIf Me.msgState = EnumMsgState.RECEIVING Then
-                    Me.msgStack = Me.msgStack & msg
+                ' Frames may come several in one read, or one across several reads: gather them all
+                Me.msgStack = Me.msgStack & msg
+                If InStr(Me.msgStack, "||>>MB<<||") Then
                     Me.msgState = EnumMsgState.RECEIVING
                 End If
 
-                If InStr(msg, "||<<MB>>||") Then
+                Dim frame As String = tcp_client.takeFrame(Me.msgStack)
+                Do Until frame Is Nothing
                     If Me.useEncryption Then
                         Dim DMsg As String = ""
                         Try
                             Dim objCryptographyFunctions As New CryptographyFunctions()
-                            DMsg = objCryptographyFunctions.Decrypt(Me.objMyKeyPair, Split(Me.msgStack, "|")(4))
+                            DMsg = objCryptographyFunctions.Decrypt(Me.objMyKeyPair, frame)
                             objCryptographyFunctions = Nothing
                         Catch ex As Exception
                             DMsg = "RSA ERROR!"
@@ -125,11 +124,16 @@ Public Class ConnectedClient
                             End If
                         End If
                     Else
-                        RaiseEvent dataReceived(Me, Split(Me.msgStack, "|")(4))
+                        RaiseEvent dataReceived(Me, frame)
                     End If
                     Me.msgState = EnumMsgState.EMPTY
-                End If
+                    frame = tcp_client.takeFrame(Me.msgStack)
+                Loop
 
+            Else
+                ' The other side closed the connection
+                RaiseEvent dataReceived(Me, "DISCONNECT")
+                Exit While
             End If
         End While
     End Sub

@@ -9,7 +9,7 @@ Public Class Form1
 
     'REMOTE PORTION
     Dim WithEvents tServer As New tcp_server
-    Dim WithEvents tcpWrap As New tcp_client
+    Dim WithEvents tcpWrap As tcp_client
     Dim calc_hWnd As IntPtr
     Dim p3 As New Process
     Dim WithEvents p4 As System.Diagnostics.Process
@@ -71,6 +71,8 @@ Public Class Form1
         myKey = genTCPKey()
         Dim rndPort As New Random
         myPort = rndPort.Next(8003, 8900)
+        ' The add-on's link is plain text
+        tcpWrap = New tcp_client("127.0.0.1", myPort)
         _tooltip.SetToolTip(txtpExtras, "Ex: -gamemode GunGame")
 
         Dim currentPort As String = getPref(txtPath.Text, "$pref::server::port".ToLower)
