@@ -584,7 +584,8 @@ Public Class Form1
 
     Private Sub tServer_tcpMsgReceived(ByVal client As ConnectedClient, ByVal msg As String) Handles tServer.tcpMsgReceived
         If blnAuthed = True Then
-            tcpWrap.SendMessage(myKey & " " & msg)
+            ' A batch holds one command a line, and the add-on wants the key on each line
+            tcpWrap.SendMessage(myKey & " " & msg.Replace(vbCrLf, vbCrLf & myKey & " "))
         End If
 
     End Sub
