@@ -18,7 +18,8 @@ Public Class RemoteLinkTests
     End Sub
 
     Private Function Login(ByVal user As String, ByVal pass As String, ByVal received As ConcurrentQueue(Of String)) As Client
-        Dim link As New Client
+        ' Made on the UI thread, as in the program, so that its disconnect timer ticks.
+        Dim link As Client = OnUi(Function() New Client)
         AddHandler link.tcpMsgReceived, Sub(msg) received.Enqueue(msg)
         link.uName = user
         link.passW = pass
@@ -44,14 +45,17 @@ Public Class RemoteLinkTests
         link.SendMessage("quit();")
         WaitFor(Function() received.Contains("ERR: READ ONLY!"), "ERR: READ ONLY!")
         Assert.Empty(atServer)
+        OnUi(Sub() link.Disconnect())
+        WaitFor(Function() server.Count = 0, "the view-only client to be dropped")
     End Sub
 
     <Fact>
     Public Sub WrongPasswordIsRefusedAndDropped()
         Dim received As New ConcurrentQueue(Of String)
-        Login("Admin", "wrong", received)
+        Dim link As Client = Login("Admin", "wrong", received)
         WaitFor(Function() received.Contains("DISCONNECT"), "DISCONNECT")
         WaitFor(Function() server.Count = 0, "the client to be dropped")
+        WaitFor(Function() link.State = Client.ConnectionState.DISCONNECTED, "the client's DISCONNECTED state")
         Assert.DoesNotContain("<CONNECTED>", received)
     End Sub
 
