@@ -66,21 +66,14 @@ Public Class ClientTests
     Public Sub CommandsGoOutTheHistoryWalksAndOutputShows()
         OnUi(Sub()
                  client.TextBox2.Text = "echo(1);"
-                 PressKey(client.TextBox2, Keys.Enter)
+                 PressKeys(client.TextBox2, Keys.Enter)
                  client.TextBox2.Text = "echo(2);"
                  client.btn_SendMessage2.PerformClick()
              End Sub)
         WaitFor(Function() atServer.Contains("echo(1);") AndAlso atServer.Contains("echo(2);"), "both commands at the master")
 
-        Dim walked As List(Of String) = OnUi(Function()
-                                                 Dim seen As New List(Of String)
-                                                 For Each key As Keys In {Keys.Up, Keys.Up, Keys.Up, Keys.Down, Keys.Down}
-                                                     PressKey(client.TextBox2, key)
-                                                     seen.Add(client.TextBox2.Text)
-                                                 Next
-                                                 Return seen
-                                             End Function)
-        Assert.Equal({"echo(2);", "echo(1);", "echo(1);", "echo(2);", ""}, walked)
+        Assert.Equal({"echo(2);", "echo(1);", "echo(1);", "echo(2);", ""},
+                     OnUi(Function() PressKeys(client.TextBox2, Keys.Up, Keys.Up, Keys.Up, Keys.Down, Keys.Down)))
 
         server.sendMessage("stamped")
         WaitFor(Function() Regex.IsMatch(Console(), "^\d+:\d+:\d+ stamped", RegexOptions.Multiline), "the time-stamped line")
@@ -110,21 +103,13 @@ Public Class ClientTests
 
         OnUi(Sub()
                  chat.txtsend.Text = "hey"
-                 PressKey(chat.txtsend, Keys.Enter)
+                 PressKeys(chat.txtsend, Keys.Enter)
                  chat.txtsend.Text = "you"
                  chat.btnSendChat.PerformClick()
              End Sub)
         WaitFor(Function() atServer.Contains("rChatAll(""(R) Remote User"",""hey"");") AndAlso
                            atServer.Contains("rChatAll(""(R) Remote User"",""you"");"), "both chat lines at the master")
-        Dim walked As List(Of String) = OnUi(Function()
-                                                 Dim seen As New List(Of String)
-                                                 For Each key As Keys In {Keys.Up, Keys.Down}
-                                                     PressKey(chat.txtsend, key)
-                                                     seen.Add(chat.txtsend.Text)
-                                                 Next
-                                                 Return seen
-                                             End Function)
-        Assert.Equal({"hey", ""}, walked)
+        Assert.Equal({"hey", ""}, OnUi(Function() PressKeys(chat.txtsend, Keys.Up, Keys.Down)))
     End Sub
 
     Private Function ColorAt(ByVal index As Integer) As Integer

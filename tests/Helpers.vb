@@ -1,3 +1,4 @@
+Imports System.Collections.Concurrent
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
@@ -58,10 +59,27 @@ Public Module Helpers
              End Function)
     End Sub
 
-    ''' <summary>Presses a key in the box: its KeyDown and KeyUp events, as the keyboard raises them.</summary>
-    Public Sub PressKey(ByVal box As Control, ByVal key As Keys)
-        For Each handler As String In {"OnKeyDown", "OnKeyUp"}
-            GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(key)})
-        Next
-    End Sub
+    ''' <summary>Logs in to a master's port with the remote client's link; what it receives is queued.</summary>
+    Public Function Login(ByVal port As Integer, ByVal user As String, ByVal pass As String, ByVal received As ConcurrentQueue(Of String)) As Blockland_Remote_Client.tcp_client
+        ' Made on the UI thread, as in the program, so that its disconnect timer ticks.
+        Dim link As Blockland_Remote_Client.tcp_client = OnUi(Function() New Blockland_Remote_Client.tcp_client)
+        AddHandler link.tcpMsgReceived, Sub(msg) received.Enqueue(msg)
+        link.uName = user
+        link.passW = pass
+        link.Connect("127.0.0.1", port)
+        Return link
+    End Function
+
+    ''' <summary>
+    ''' Presses each key in turn in the box, raising its KeyDown and KeyUp events as the keyboard
+    ''' does, and gives what the box holds after each key.
+    ''' </summary>
+    Public Function PressKeys(ByVal box As Control, ByVal ParamArray keys() As Keys) As String()
+        Return keys.Select(Function(key)
+                               For Each handler As String In {"OnKeyDown", "OnKeyUp"}
+                                   GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(key)})
+                               Next
+                               Return box.Text
+                           End Function).ToArray
+    End Function
 End Module

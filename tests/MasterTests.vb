@@ -1,6 +1,5 @@
 Imports System.Collections.Concurrent
 Imports Master = blThread.Form1
-Imports RemoteLink = Blockland_Remote_Client.tcp_client
 
 ''' <summary>
 ''' The console master's own form, started in this test folder, which the build makes a game folder
@@ -68,11 +67,7 @@ Public Class MasterTests
 
             ' A remote admin's commands reach the game, and the game's output reaches the client.
             Dim received As New ConcurrentQueue(Of String)
-            Dim remote As New RemoteLink
-            AddHandler remote.tcpMsgReceived, Sub(msg) received.Enqueue(msg)
-            remote.uName = OnUi(Function() master.txtUser.Text)
-            remote.passW = OnUi(Function() master.txtPass.Text)
-            remote.Connect("127.0.0.1", 25000)
+            Dim remote = Login(25000, OnUi(Function() master.txtUser.Text), OnUi(Function() master.txtPass.Text), received)
             WaitFor(Function() received.Contains("<CONNECTED>"), "the remote login")
             WaitFor(Function() OnUi(Function() master.txtClientCount.Text) = "1", "Connected Clients to show 1")
             remote.SendMessage("echo(""one"");" & vbCrLf & "echo(""two"");")
@@ -84,11 +79,7 @@ Public Class MasterTests
                      master.btnUserPass.PerformClick()
                  End Sub)
             Dim later As New ConcurrentQueue(Of String)
-            Dim newLogin As New RemoteLink
-            AddHandler newLogin.tcpMsgReceived, Sub(msg) later.Enqueue(msg)
-            newLogin.uName = OnUi(Function() master.txtUser.Text)
-            newLogin.passW = "newPass"
-            newLogin.Connect("127.0.0.1", 25000)
+            Login(25000, OnUi(Function() master.txtUser.Text), "newPass", later)
             WaitFor(Function() later.Contains("<CONNECTED>"), "a login with the new password")
         Finally
             OnUi(Sub()

@@ -17,20 +17,10 @@ Public Class RemoteLinkTests
         server.startListen(port)
     End Sub
 
-    Private Function Login(ByVal user As String, ByVal pass As String, ByVal received As ConcurrentQueue(Of String)) As Client
-        ' Made on the UI thread, as in the program, so that its disconnect timer ticks.
-        Dim link As Client = OnUi(Function() New Client)
-        AddHandler link.tcpMsgReceived, Sub(msg) received.Enqueue(msg)
-        link.uName = user
-        link.passW = pass
-        link.Connect("127.0.0.1", port)
-        Return link
-    End Function
-
     <Fact>
     Public Sub AdminLoginIsConnectedAndItsCommandReachesTheMaster()
         Dim received As New ConcurrentQueue(Of String)
-        Dim link As Client = Login("Admin", "secret", received)
+        Dim link As Client = Login(port, "Admin", "secret", received)
         WaitFor(Function() received.Contains("<CONNECTED>"), "<CONNECTED>")
         link.SendMessage("echo(""hello"");")
         WaitFor(Function() atServer.Contains("echo(""hello"");"), "the command at the master")
@@ -40,7 +30,7 @@ Public Class RemoteLinkTests
     <Fact>
     Public Sub ViewOnlyLoginOnlyWatches()
         Dim received As New ConcurrentQueue(Of String)
-        Dim link As Client = Login("User", "viewOnly", received)
+        Dim link As Client = Login(port, "User", "viewOnly", received)
         WaitFor(Function() received.Contains("<CONNECTED>-VONLY"), "<CONNECTED>-VONLY")
         link.SendMessage("quit();")
         WaitFor(Function() received.Contains("ERR: READ ONLY!"), "ERR: READ ONLY!")
@@ -52,7 +42,7 @@ Public Class RemoteLinkTests
     <Fact>
     Public Sub WrongPasswordIsRefusedAndDropped()
         Dim received As New ConcurrentQueue(Of String)
-        Dim link As Client = Login("Admin", "wrong", received)
+        Dim link As Client = Login(port, "Admin", "wrong", received)
         WaitFor(Function() received.Contains("DISCONNECT"), "DISCONNECT")
         WaitFor(Function() server.Count = 0, "the client to be dropped")
         WaitFor(Function() link.State = Client.ConnectionState.DISCONNECTED, "the client's DISCONNECTED state")
@@ -62,7 +52,7 @@ Public Class RemoteLinkTests
     <Fact>
     Public Sub LongBatchesArriveWholeAndInOrder()
         Dim received As New ConcurrentQueue(Of String)
-        Login("Admin", "secret", received)
+        Login(port, "Admin", "secret", received)
         WaitFor(Function() received.Contains("<CONNECTED>"), "<CONNECTED>")
         Dim lines = Enumerable.Range(1, 300).Select(Function(i) "console line " & i & " of the game's output").ToList()
         For batch As Integer = 0 To 29
