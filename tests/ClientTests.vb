@@ -51,7 +51,7 @@ Public Class ClientTests
         WaitFor(Function() OnUi(Function() client.lblUserCount.Text) = "2 users online", "the player count")
         Assert.Equal("Host", OnUi(Function() client.getPref("$pref::player::netname")))
         Assert.Equal("HostStand-in", OnUi(Function() client.lblServerName.Text))
-        Assert.EndsWith(" - HostStand-in", OnUi(Function() client.Text))
+        Assert.Equal("Blockland Remote Console Client - v0.062a - HostStand-in", OnUi(Function() client.Text))
         Assert.Equal("Chat Interface - HostStand-in", OnUi(Function() chat.Text))
         Assert.Equal("CONNECTED", OnUi(Function() client.lblState.Text))
         Assert.False(OnUi(Function() client.txtServer.Enabled Or client.txtPort.Enabled))
