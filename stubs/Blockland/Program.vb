@@ -7,7 +7,6 @@
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Text
 Imports System.Text.RegularExpressions
 Imports System.Threading
 
