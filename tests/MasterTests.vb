@@ -50,12 +50,14 @@ Public Class MasterTests
 
         OnUi(Sub()
                  master.txtPath.Text = gameFolder
+                 master.txtpExtras.Text = "-gamemode GunGame"
                  master.btn_Launch.PerformClick()
              End Sub)
         Assert.Contains("ElmeRiaTCP.listen(", File.ReadAllText(addOn))
         Assert.Contains("$AddOn__System_TCPConsole = 1;", File.ReadAllText(Path.Combine(gameFolder, "config", "server", "ADD_ON_LIST.cs")))
         Try
             WaitFor(Function() console().Contains("Remote connection Authed"), "the authenticated link to the add-on", 40)
+            Assert.Contains("-profilePath " & gameFolder & " -gamemode GunGame", console())
             Assert.True(OnUi(Function() master.Button3.Enabled AndAlso master.btnQuit.Enabled))
             Assert.DoesNotContain("ElmeRiaTCP.listen(", File.ReadAllText(addOn))
 

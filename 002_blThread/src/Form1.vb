@@ -207,7 +207,7 @@ Public Class Form1
         With p4.StartInfo
             .FileName = tPath & "\Blockland.exe"
 
-            .Arguments = "ptlaaxobimwroe -dedicated -map slatecement -profilePath " & pExtras & " " & Chr(34) & tPath & Chr(34)
+            .Arguments = "ptlaaxobimwroe -dedicated -map slatecement -profilePath " & Chr(34) & tPath & Chr(34) & " " & pExtras
 
             .UseShellExecute = False
             .CreateNoWindow = True

@@ -2,8 +2,8 @@
 ' here. It does what the console master needs of the game: it prints start-up lines, loads the
 ' add-ons enabled in config/server/ADD_ON_LIST.cs, serves the TCP console add-on's port as that
 ' add-on's script does, says "Server is now running", and runs the few calls this project sends.
-' Its game folder is the last argument, the path that the console master gives after -profilePath
-' (else its own folder); its players are listed in players.txt there.
+' Its game folder is the path that the console master gives after -profilePath (else its own
+' folder); its players are listed in players.txt there.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -18,7 +18,8 @@ Module Program
 
     Sub Main(ByVal args As String())
         Dim started As Date = Now
-        If args.Length > 0 Then gameFolder = args.Last()
+        Dim profilePath As Integer = Array.IndexOf(args, "-profilePath")
+        If profilePath >= 0 AndAlso profilePath + 1 < args.Length Then gameFolder = args(profilePath + 1)
         Echo("Blockland dedicated server (stand-in)")
         Echo("Arguments: " & String.Join(" ", args))
         For Each line As String In File.ReadAllLines(Path.Combine(gameFolder, "config", "server", "prefs.cs"))
