@@ -427,6 +427,8 @@ Public Class Form1
             System.Console.WriteLine("The file could not be read:")
 
             MsgBox(ex.Message)
+            ' Only a missing list is written anew: one that is there but can't be read is left as it is
+            If System.IO.File.Exists(tAddon) Then Exit Sub
         End Try
 
 
