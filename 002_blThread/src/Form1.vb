@@ -506,6 +506,8 @@ Public Class Form1
     'here are other events that the form handles. 
     'the class can just send the string back to the form to handle how it wants
     Private Sub tcpWrap_ConnectionStateChange(ByVal ConnectionStateChange As blThread.tcp_client.ConnectionState) Handles tcpWrap.ConnectionStateChange
+        ' A new link to the add-on has to send AUTH again
+        If ConnectionStateChange = tcp_client.ConnectionState.DISCONNECTED Then blnAuthed = False
     End Sub
 
     Private Sub tcpWrap_tcpMsgReceived(ByVal msg As String) Handles tcpWrap.tcpMsgReceived
