@@ -345,7 +345,6 @@ Partial Class Form1
         Me.txtvPass.Name = "txtvPass"
         Me.txtvPass.Size = New System.Drawing.Size(155, 20)
         Me.txtvPass.TabIndex = 28
-        Me.txtvPass.Text = "viewOnly"
         Me.txtvPass.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'Label9
@@ -398,7 +397,6 @@ Partial Class Form1
         Me.txtPass.Name = "txtPass"
         Me.txtPass.Size = New System.Drawing.Size(155, 20)
         Me.txtPass.TabIndex = 28
-        Me.txtPass.Text = "elmeria"
         Me.txtPass.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'Label11
