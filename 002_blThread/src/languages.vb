@@ -695,7 +695,7 @@ Public Class languages
         phoneticAlpha(75) = "minus"
         phoneticAlpha(76) = " Unterstrich"
         phoneticAlpha(77) = "gleich"
-        phoneticAlpha(78) = "more"
+        phoneticAlpha(78) = "plus"
         phoneticAlpha(79) = " öffnende Klammer carree "
         phoneticAlpha(80) = " carree geschlossene Klammer "
         phoneticAlpha(81) = " Klammer auf "
