@@ -45,6 +45,8 @@ Public Class tcp_client
     Dim msgState As EnumMsgState
 
     Dim msgStack As String = ""
+    ' Keeps the bytes of a character that one read cut off for the next
+    Dim utf8Decoder As Decoder = Encoding.UTF8.GetDecoder()
 
     Public Sub New()
         'Set inital connection state
@@ -160,7 +162,9 @@ Public Class tcp_client
         If readBytes > 0 Then
 
             Dim decResult As String
-            decResult = System.Text.Encoding.UTF8.GetString(readBuffer, 0, readBytes)
+            Dim decChars(utf8Decoder.GetCharCount(readBuffer, 0, readBytes) - 1) As Char
+            utf8Decoder.GetChars(readBuffer, 0, readBytes, decChars, 0)
+            decResult = New String(decChars)
 
 
             ' Frames may come several in one read, or one across several reads: gather them all
