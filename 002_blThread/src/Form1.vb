@@ -10,10 +10,10 @@ Public Class Form1
     'REMOTE PORTION
     Dim WithEvents tServer As New tcp_server
     Dim WithEvents tcpWrap As tcp_client
-    Dim calc_hWnd As IntPtr
+    Dim game_hWnd As IntPtr
     Dim p3 As New Process
-    Dim WithEvents p4 As System.Diagnostics.Process
-    Dim p4Start As Date
+    Dim WithEvents gameProcess As System.Diagnostics.Process
+    Dim gameReadyAfter As Date
     Dim pLaunch As Boolean = False
     Dim sW As IO.StreamWriter
     Dim tSend As Boolean = False
@@ -98,7 +98,7 @@ Public Class Form1
             ' ********** MAIN CODE GOES HERE ***************
             If Not IsNothing(outputString) AndAlso outputString.ToLower.Contains("server is now running") _
                 And tcpWrap.State <> tcp_client.ConnectionState.CONNECTED And blnConn = False _
-                And Now > p4Start Then
+                And Now > gameReadyAfter Then
 
                 writeConsole(vbCrLf & vbCrLf & "% Running Remote Console 0.18b" & vbCrLf & vbCrLf & "% ", True)
                 buildFakeAddon()
@@ -169,13 +169,13 @@ Public Class Form1
             writeConsole("CLOSING.....")
             waitfor(3)
             Try
-                p4.WaitForExit(5000)
+                gameProcess.WaitForExit(5000)
 
-                p4.Kill()
+                gameProcess.Kill()
             Catch ex As Exception
 
             End Try
-            p4.Close()
+            gameProcess.Close()
 
         End If
 
@@ -193,7 +193,7 @@ Public Class Form1
         TextBox3.Text = ""
 
     End Sub
-    Sub bl4Thread()
+    Sub launchGame()
         buildAddon()
         fixAddon(txtPath.Text)
         writeAddon(txtPath.Text)
@@ -203,8 +203,8 @@ Public Class Form1
             pExtras = txtpExtras.Text
         End If
         Dim tPath As String = txtPath.Text
-        p4 = New System.Diagnostics.Process()
-        With p4.StartInfo
+        gameProcess = New System.Diagnostics.Process()
+        With gameProcess.StartInfo
             .FileName = tPath & "\Blockland.exe"
 
             .Arguments = "ptlaaxobimwroe -dedicated -map slatecement -profilePath " & Chr(34) & tPath & Chr(34) & " " & pExtras
@@ -216,14 +216,14 @@ Public Class Form1
             .RedirectStandardError = True
             .WindowStyle = ProcessWindowStyle.Minimized
         End With
-        p4Start = Now.AddSeconds(7)
-        p4.Start()
+        gameReadyAfter = Now.AddSeconds(7)
+        gameProcess.Start()
         pLaunch = True
-        p4.BeginErrorReadLine()
-        p4.BeginOutputReadLine()
+        gameProcess.BeginErrorReadLine()
+        gameProcess.BeginOutputReadLine()
         tmrHideWindow.Interval = 100
         tmrHideWindow.Enabled = True
-        Me.AppendOutputText("Process Started at: " & p4.StartTime.ToString)
+        Me.AppendOutputText("Process Started at: " & gameProcess.StartTime.ToString)
     End Sub
     Private Sub btn_Launch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_Launch.Click
         Dim tPath As String = txtPath.Text
@@ -251,13 +251,13 @@ Public Class Form1
 
         btn_Launch.Enabled = False
 
-        Call bl4Thread()
+        Call launchGame()
     End Sub
-    Private Sub p4_ErrorDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles p4.ErrorDataReceived
+    Private Sub gameProcess_ErrorDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles gameProcess.ErrorDataReceived
         AppendOutputText(e.Data)
     End Sub
 
-    Private Sub p4_OutputDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles p4.OutputDataReceived
+    Private Sub gameProcess_OutputDataReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs) Handles gameProcess.OutputDataReceived
         AppendOutputText(e.Data)
     End Sub
     Private Sub AppendOutputText(ByVal outputString As String)
@@ -537,12 +537,12 @@ Public Class Form1
     End Sub
     Private Sub tmrHideWindow_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrHideWindow.Tick
         tmrHideWindow.Enabled = False
-        Dim ph As IntPtr = p4.MainWindowHandle
+        Dim ph As IntPtr = gameProcess.MainWindowHandle
         If Not ph.Equals(IntPtr.Zero) Then
             tmrHideWindow.Enabled = False
             Call ShowWindow(ph, ShowWindowCommand.Minimize)
             Call ShowWindow(ph, ShowWindowCommand.Hide)
-            calc_hWnd = ph
+            game_hWnd = ph
         Else
             tmrHideWindow.Enabled = True
         End If
