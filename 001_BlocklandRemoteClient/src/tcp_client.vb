@@ -152,7 +152,7 @@ Public Class tcp_client
 
         Try
             ' when reading is complete, read the string from the buffer.
-            readBytes = CInt(client.GetStream.EndRead(ar))
+            readBytes = client.GetStream.EndRead(ar)
         Catch e As Exception
             ' Connection closed by other side
             cState = ConnectionState.DISCONNECTED
@@ -197,8 +197,7 @@ Public Class tcp_client
                     Else
                         'If not then look if it is the part where we request the auth
                         If deMsg.Contains("!AUTH!=") Then
-                            Dim strMsg As String = Trim(Split(deMsg, "=")(1))
-                            strNonce = strMsg
+                            strNonce = Trim(Split(deMsg, "=")(1))
                             Dim md5crypto As New md5crypto
                             SendMessage("!AUTH!=" & (md5crypto.MD5EncodePassword(strUser & strPass & strNonce)))
 
