@@ -406,37 +406,37 @@ Public Class Form1
     End Sub
 
     Private Sub tmrSendQ_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrSendQ.Tick
-        Dim tmpI As Integer
-        tmpI = 1
+        Dim msgCount As Integer
+        msgCount = 1
         If sendQueue.Count > 0 Then
-            Dim tmpVal As String
-            tmpVal = ""
+            Dim tmpMsg As String
+            tmpMsg = ""
             'hopefully a change has occured in our queue
             'how many we transmit 
 
             If sendQueue.Count > 20 Then
-                tmpI = 10
+                msgCount = 10
             ElseIf sendQueue.Count > 10 Then
-                tmpI = 7
+                msgCount = 7
             ElseIf sendQueue.Count > 5 Then
-                tmpI = 4
+                msgCount = 4
             ElseIf sendQueue.Count > 2 Then
-                tmpI = 2
+                msgCount = 2
             Else
-                tmpI = 1
+                msgCount = 1
             End If
 
-            ' tmpI never exceeds Count, so Dequeue never runs on an empty queue. Commands are
+            ' msgCount never exceeds Count, so Dequeue never runs on an empty queue. Commands are
             ' joined by CRLF with no trailing separator.
-            For i As Integer = 1 To tmpI
+            For i As Integer = 1 To msgCount
                 'if we are on 5, maybe the queue is reali big so there must be seperators
-                If i < tmpI Then
-                    tmpVal &= sendQueue.Dequeue & vbCrLf
+                If i < msgCount Then
+                    tmpMsg &= sendQueue.Dequeue & vbCrLf
                 Else
-                    tmpVal &= sendQueue.Dequeue
+                    tmpMsg &= sendQueue.Dequeue
                 End If
             Next i
-            tcpWrap.SendMessage(tmpVal)
+            tcpWrap.SendMessage(tmpMsg)
 
         End If
     End Sub
