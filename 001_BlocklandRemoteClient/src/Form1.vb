@@ -3,9 +3,6 @@ Option Explicit On
 Imports System.Threading
 Imports System.Net.Sockets
 
-Imports DAP_KeyRing.aesCrypto
-
-
 Public Class Form1
     Dim appVersion As String = "0.062a"
     WithEvents tcpWrap As New tcp_client

@@ -2,8 +2,6 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
 Imports DAP_KeyRing.PublicKeyGenerator
-Imports DAP_KeyRing.Banker
-Imports DAP_KeyRing.Depositor
 Imports DAP_KeyRing
 Imports DAP_KeyRing.KeyPair
 Public Class ConnectedClient
